@@ -1110,9 +1110,11 @@ Public Class F010
         ' Matches the sorter set just above, so the next click on column 0 passes False.
         Me.column_no(0) = 1
 
+#If NET Then
         For i As Integer = 0 To Me.ListView1.Groups.Count - 1
             Me.ListView1.Groups(i).CollapsedState = ListViewGroupCollapsedState.Expanded
         Next
+#End If
 
         ' ヒット件数表示
         Select Case Me.txTarget.SelectedIndex
