@@ -762,10 +762,9 @@ Public Class F010
         End If
 
         TxKeyword.Items.Clear()
+        keywordLog1.Clear()
 
         If File.Exists(aFilePath) Then
-
-            keywordLog1.Clear()
 
             keywordLog1.AddRange(File.ReadAllLines(aFilePath, Encoding.UTF8))
 

@@ -31,6 +31,10 @@ Public Class FileWatcher1
     End Sub
 
     Private Sub watcher_Changed(sender As Object, e As FileSystemEventArgs)
+        '閉じたフォームに届いた通知は無視する
+        If watcher Is Nothing Then
+            Exit Sub
+        End If
         If TypeOf form1 Is F010 Then
             Dim tForm As F010 = CType(form1, F010)
             tForm.loadFavorite()
