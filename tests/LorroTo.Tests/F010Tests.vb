@@ -225,36 +225,30 @@ Public Class F010Tests
     <Fact>
     Public Sub J9_theResultMenuOpensExplorerAndCopiesThePath()
         Dim tDir As String = newDir("f.txt", "sub/")
-        Dim tBin As String = newDir()
-        File.WriteAllText(tBin & "/explorer.exe", "#!/bin/sh" & vbLf & "echo ""$*"" >> " & tBin & "/called" & vbLf)
-        Process.Start("chmod", "+x " & tBin & "/explorer.exe").WaitForExit()
-        Dim tPath As String = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", tBin & ":" & tPath)
-        Try
-            Dim tForm As F010 = openF010()
-            tForm.TxPath1.Text = tDir
-            search(tForm)
-            For Each tItem As ListViewItem In tForm.ListView1.Items
-                tItem.Selected = True
-                tForm.OpenToolStripMenuItem.PerformClick()
-                pump(Function() File.Exists(tBin & "/called") AndAlso File.ReadAllLines(tBin & "/called").Length = tItem.Index + 1)
-            Next
-            Assert.Equal({"/select," & tDir & "/f.txt", tDir & "/sub"}, File.ReadAllLines(tBin & "/called"))
-            tForm.ListView1.Items(0).Selected = True
-            tForm.CopyAsPathToolStripMenuItem.PerformClick()
-            Assert.Equal("""" & tDir & "/f.txt""", Clipboard.GetText)
-        Finally
-            Environment.SetEnvironmentVariable("PATH", tPath)
-        End Try
+        Dim tCalls As String = recordExplorer()
+        Dim tForm As F010 = openF010()
+        tForm.TxPath1.Text = tDir
+        search(tForm)
+        For Each tItem As ListViewItem In tForm.ListView1.Items
+            tItem.Selected = True
+            tForm.OpenToolStripMenuItem.PerformClick()
+        Next
+        Assert.Equal({"/select," & tDir & "/f.txt", tDir & "/sub"}, calls(tCalls, 2))
+        tForm.ListView1.Items(0).Selected = True
+        tForm.CopyAsPathToolStripMenuItem.PerformClick()
+        Assert.Equal("""" & tDir & "/f.txt""", Clipboard.GetText)
     End Sub
 
     <Fact>
-    Public Sub J10_aDoubleClickOnAResultThatIsGoneGetsAMessage()
+    Public Sub J10_aDoubleClickOpensAResultAndOneThatIsGoneGetsAMessage()
         Dim tDir As String = newDir("f.txt")
+        Dim tCalls As String = recordExplorer()
         Dim tForm As F010 = openF010()
         tForm.TxPath1.Text = tDir
         search(tForm)
         tForm.ListView1.Items(0).Selected = True
+        raise(tForm, "ListView1_MouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+        Assert.Equal({"/select," & tDir & "/f.txt"}, calls(tCalls, 1))
         File.Delete(tDir & "/f.txt")
         raise(tForm, "ListView1_MouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
         Assert.Equal({"対象のファイル(またはフォルダ)が存在しません。" & vbLf & "削除かリネームが行われているようです。"}, messages)

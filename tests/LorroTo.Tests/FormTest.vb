@@ -15,6 +15,7 @@ Public MustInherit Class FormTest
     Private WithEvents dialogTimer As New System.Windows.Forms.Timer With {.Interval = 100}
     Private handled As New HashSet(Of Form)
     Private tempDirs As New List(Of String)
+    Private oldPath As String = Environment.GetEnvironmentVariable("PATH")
 
     Public Sub New()
         deleteSettings()
@@ -89,6 +90,21 @@ Public MustInherit Class FormTest
         Return tDir
     End Function
 
+    'a recording explorer.exe (and EXPLORER.EXE) first on PATH; returns the file of its calls
+    Protected Function recordExplorer() As String
+        Dim tBin As String = newDir()
+        File.WriteAllText(tBin & "/explorer.exe", "#!/bin/sh" & vbLf & "echo ""$*"" >> " & tBin & "/called" & vbLf)
+        Process.Start("chmod", "+x " & tBin & "/explorer.exe").WaitForExit()
+        Process.Start("ln", "-s explorer.exe " & tBin & "/EXPLORER.EXE").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", tBin & ":" & oldPath)
+        Return tBin & "/called"
+    End Function
+
+    Protected Shared Function calls(iFile As String, iCount As Integer) As String()
+        pump(Function() File.Exists(iFile) AndAlso File.ReadAllLines(iFile).Length >= iCount, 5)
+        Return If(File.Exists(iFile), File.ReadAllLines(iFile), {})
+    End Function
+
     Protected Shared Function listed(iForm As F010, Optional iColumn As Integer = 1) As String()
         Return iForm.ListView1.Items.Cast(Of ListViewItem).Select(Function(t) t.SubItems(iColumn).Text).ToArray
     End Function
@@ -138,6 +154,7 @@ Public MustInherit Class FormTest
         Next
         Application.DoEvents()
         dialogTimer.Dispose()
+        Environment.SetEnvironmentVariable("PATH", oldPath)
         deleteSettings()
         For Each tDir As String In tempDirs
             Directory.Delete(tDir, True)
