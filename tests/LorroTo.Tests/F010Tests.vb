@@ -232,6 +232,7 @@ Public Class F010Tests
         For Each tItem As ListViewItem In tForm.ListView1.Items
             tItem.Selected = True
             tForm.OpenToolStripMenuItem.PerformClick()
+            calls(tCalls, tItem.Index + 1)
         Next
         Assert.Equal({"/select," & tDir & "/f.txt", tDir & "/sub"}, calls(tCalls, 2))
         tForm.ListView1.Items(0).Selected = True

@@ -18,6 +18,10 @@ Public MustInherit Class FormTest
     Private oldPath As String = Environment.GetEnvironmentVariable("PATH")
 
     Public Sub New()
+        'the test command points HOME at a new temporary folder: never remove a real user's settings
+        If Not getIniPath().StartsWith(Path.GetTempPath) Then
+            Throw New InvalidOperationException("HOME is not a temporary folder: " & getIniPath())
+        End If
         deleteSettings()
         dialogTimer.Start()
     End Sub
