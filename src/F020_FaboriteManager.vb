@@ -206,7 +206,7 @@ Public Class F020_FaboriteManager
         For Each listViewItem As ListViewItem In ListView1.Items
             ' Exact, case-sensitive match against the stored paths, which have no trailing
             ' backslash.
-            If listViewItem.Text = iPath1 Then
+            If listViewItem.Text = iPath1.TrimEnd("\"c) Then
                 Return True
             End If
         Next

@@ -54,7 +54,7 @@ Public Class F020Tests
         File.WriteAllLines(getFavoritePath, {favouriteLine(tKept, "2024/01/01 10:00:00")})
         Dim tManager As New F020_FaboriteManager
         tManager.Show()
-        For Each tStep In {pick(tKept), pick(Nothing), pick(tAdded)}
+        For Each tStep In {pick(tKept & "\"), pick(Nothing), pick(tAdded)}
             dialogSteps.Enqueue(tStep)
         Next
         tManager.btAdd.PerformClick()
