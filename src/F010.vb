@@ -539,17 +539,17 @@ Public Class F010
         fw1.stopWatcher()
 
         ' StreamWriterクラスのインスタンスを作成 
-        Dim sw As New StreamWriter(filePath, False, encoding)
+        Using sw As New StreamWriter(filePath, False, encoding)
 
-        ' List(Of Favorite)の各行をファイルに書き込む 
-        For Each tFav As Favorite In aFavoriteList
-            ' Same line format that loadFavorite and removeFavorite parse: path, tab, then the
-            ' date as yyyy/MM/dd HH:mm:ss.
-            sw.WriteLine(String.Join(vbTab, tFav.Path, tFav.AddDate.ToString("yyyy/MM/dd HH:mm:ss")))
-        Next
+            ' List(Of Favorite)の各行をファイルに書き込む 
+            For Each tFav As Favorite In aFavoriteList
+                ' Same line format that loadFavorite and removeFavorite parse: path, tab, then the
+                ' date as yyyy/MM/dd HH:mm:ss.
+                sw.WriteLine(String.Join(vbTab, tFav.Path, tFav.AddDate.ToString("yyyy/MM/dd HH:mm:ss")))
+            Next
 
         ' StreamWriterを閉じる　これを行わないと、最後のWriteLineメソッドで書き込んだデータがファイルに書き込まれません。 
-        sw.Close()
+        End Using
 
         '処理中にフォルダ変化の監視にかかるのを防ぐため一時停止解除
         fw1.startWatcher(Me)
@@ -635,15 +635,15 @@ Public Class F010
         fw1.stopWatcher()
 
         ' StreamWriterクラスのインスタンスを作成 
-        Dim sw As StreamWriter = New StreamWriter(filePath, False, encoding)
+        Using sw As StreamWriter = New StreamWriter(filePath, False, encoding)
 
-        ' List(Of Favorite)の各行をファイルに書き込む 
-        For Each tFav As Favorite In aFavoriteList
-            sw.WriteLine(String.Join(vbTab, tFav.Path, tFav.AddDate.ToString("yyyy/MM/dd HH:mm:ss")))
-        Next
+            ' List(Of Favorite)の各行をファイルに書き込む 
+            For Each tFav As Favorite In aFavoriteList
+                sw.WriteLine(String.Join(vbTab, tFav.Path, tFav.AddDate.ToString("yyyy/MM/dd HH:mm:ss")))
+            Next
 
         ' StreamWriterを閉じる　これを行わないと、最後のWriteLineメソッドで書き込んだデータがファイルに書き込まれません。 
-        sw.Close()
+        End Using
 
 
         '処理中にフォルダ変化の監視にかかるのを防ぐため一時停止解除
@@ -1068,9 +1068,9 @@ Public Class F010
                 Try
                     iconIndex = Common1.getIconIndex(firstStageItem.FullName, Me.imageList1)
                 Catch
-                    ' Index 0 is the folder image added in F010_Load. The failure is cached as
-                    ' well, so that key is not retried during this search.
-                    iconIndex = 0
+                    ' Index 1 is the default file image added in F010_Load. The failure is cached
+                    ' as well, so that key is not retried during this search.
+                    iconIndex = 1
                 End Try
                 iconIndexCache(cacheKey) = iconIndex
             End If

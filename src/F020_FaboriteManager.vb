@@ -112,17 +112,17 @@ Public Class F020_FaboriteManager
         Dim filePath As String = Common1.getFavoritePath()
         Dim encoding As Encoding = Encoding.UTF8
         ' Overwrites the whole file in the format that loadFaborite reads back.
-        Dim writer As New IO.StreamWriter(filePath, False, encoding)
+        Using writer As New IO.StreamWriter(filePath, False, encoding)
 
-        For Each listViewItem As ListViewItem In ListView1.Items
-            ' 行内の各アイテムをタブ区切りで連結
-            Dim row As String = String.Join(ControlChars.Tab, New String() {listViewItem.Text, listViewItem.SubItems(1).Text})
+            For Each listViewItem As ListViewItem In ListView1.Items
+                ' 行内の各アイテムをタブ区切りで連結
+                Dim row As String = String.Join(ControlChars.Tab, New String() {listViewItem.Text, listViewItem.SubItems(1).Text})
 
-            ' ファイルに行を書き込む
-            writer.WriteLine(row)
-        Next
+                ' ファイルに行を書き込む
+                writer.WriteLine(row)
+            Next
 
-        writer.Close()
+        End Using
         ' Cleared before Close so that FormClosing does not ask about unsaved changes.
         dirty = False
         Me.Close()
