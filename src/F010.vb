@@ -931,8 +931,7 @@ Public Class F010
             Catch ex As Exception
 
             End Try
-            Dim path As String = Application.ExecutablePath
-            Process.Start(path, "<>restart<>")
+            Process.Start(Application.ExecutablePath, "<>restart<>")
             ' Set before Application.Exit so that F010_Closing skips its own save. The state was
             ' already saved just above, and the new instance may already be reading it.
             nosaveFlg = True
@@ -1030,14 +1029,14 @@ Public Class F010
         Dim perFileExt As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {".exe", ".dll", ".ico", ".cpl", ".scr"}
 
 
-        For Each firstStageItem As SearchResultItem In results
+        For Each resultItem As SearchResultItem In results
 
-            Dim lastWriteStr As String = firstStageItem.LastWriteTime.ToString("yyyy/MM/dd HH:mm:ss")
+            Dim lastWriteStr As String = resultItem.LastWriteTime.ToString("yyyy/MM/dd HH:mm:ss")
 
-            If firstStageItem.IsDirectory Then
-                Dim lvi As New ListViewItem(firstStageItem.FullName, 0)  ' フォルダアイコンは image index 0
-                lvi.ToolTipText = firstStageItem.FullName
-                lvi.SubItems.Add(firstStageItem.Name)
+            If resultItem.IsDirectory Then
+                Dim lvi As New ListViewItem(resultItem.FullName, 0)  ' フォルダアイコンは image index 0
+                lvi.ToolTipText = resultItem.FullName
+                lvi.SubItems.Add(resultItem.Name)
                 lvi.SubItems.Add("")
                 lvi.SubItems.Add(lastWriteStr)
                 If bAdd_Group Then
@@ -1049,14 +1048,14 @@ Public Class F010
                 Continue For
             End If
 
-            Dim ext = firstStageItem.Extension ' 拡張子（"." を含む想定）
+            Dim ext = resultItem.Extension ' 拡張子（"." を含む想定）
             Dim cacheKey As String
 
             ' These file types can carry their own icon, so they are cached per full path. Every
             ' other file shares one entry per extension. For example, 300 .txt files cost one
             ' getIconIndex call, while 300 .exe files cost 300.
             If perFileExt.Contains(ext) Then
-                cacheKey = firstStageItem.FullName.ToLowerInvariant()  ' 個別アイコンキーは FullName をキーにする
+                cacheKey = resultItem.FullName.ToLowerInvariant()  ' 個別アイコンキーは FullName をキーにする
             Else
                 cacheKey = ext
             End If
@@ -1066,7 +1065,7 @@ Public Class F010
                 iconIndex = iconIndexCache(cacheKey)
             Else
                 Try
-                    iconIndex = Common1.getIconIndex(firstStageItem.FullName, Me.imageList1)
+                    iconIndex = Common1.getIconIndex(resultItem.FullName, Me.imageList1)
                 Catch
                     ' Index 1 is the default file image added in F010_Load. The failure is cached
                     ' as well, so that key is not retried during this search.
@@ -1075,9 +1074,9 @@ Public Class F010
                 iconIndexCache(cacheKey) = iconIndex
             End If
 
-            Dim fitem As New ListViewItem(firstStageItem.FullName, iconIndex)
-            fitem.ToolTipText = firstStageItem.FullName
-            fitem.SubItems.Add(firstStageItem.Name)
+            Dim fitem As New ListViewItem(resultItem.FullName, iconIndex)
+            fitem.ToolTipText = resultItem.FullName
+            fitem.SubItems.Add(resultItem.Name)
             fitem.SubItems.Add(ext.TrimStart("."c))
             fitem.SubItems.Add(lastWriteStr)
             If bAdd_Group Then
